@@ -625,4 +625,8 @@ Partial Public Module UserCode
     Public Sub DataFormat_267ada3b(ByVal e As Foxtable.BindingEventArgs) '加班金额.DataFormat
         e.Value = GetDigit(CStr(e.Value), 6, "￥"c)
     End Sub
+    ''' <summary>True when the .NET runtime is 2.0 SP1 (2.0.50727.1433) or later; the Excel reports need it.</summary>
+    Public Function net20sp1() As Boolean
+        Return Environment.Version >= New Version(2, 0, 50727, 1433)
+    End Function
 End Module

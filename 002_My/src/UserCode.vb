@@ -2,7 +2,7 @@ Option Compare Text
 
 Imports Foxtable
 
-Public Module UserCode
+Partial Public Module UserCode
 
 	'下面是当前行位置改变时发生的事件
 

@@ -2,7 +2,7 @@ Option Compare Text
 Imports Foxtable
 Imports Foxtable.GlobalProperties
 
-Public Module UserCode
+Partial Public Module UserCode
 
 #Region "动态加载"
     Public Sub BeforeLoadInnerTable(ByVal e As BeforeLoadInnerTableEventArgs)
