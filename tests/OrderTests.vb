@@ -30,6 +30,7 @@ Public Class OrderTests
             Assert.Equal({"导航", Name}, Forms.Values.Where(Function(f) f.Opened AndAlso f.TableName = "订单").Select(Function(f) f.Name))
             Assert.True(Orders.Redraw)
             If Name.StartsWith("订单") AndAlso Not Name.EndsWith("2") Then
+                Assert.True(Orders.Focused)
                 ' The first quarter of 2010, both ends included.
                 Assert.Equal({"2010-01-01", "2010-03-31"}, Orders.Rows.Cast(Of DataRowView).Select(Function(r) CDate(r("日期")).ToString("yyyy-MM-dd")))
             Else
