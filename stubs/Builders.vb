@@ -58,11 +58,11 @@ Namespace Foxtable
                 Dim Keys = RowGroups.Select(Function(d) d.Key(r)).ToArray()
                 Dim Id = String.Join(vbTab, Keys)
                 If Not Found.ContainsKey(Id) Then Found(Id) = Result.Rows.Add(Keys)
+                Dim Row = Found(Id)
                 Dim Cross = String.Join("_", ColGroups.Select(Function(d) String.Format(d.Pattern, d.Key(r))))
                 For Each t In Totals
                     Dim Col = If(ColGroups.Count = 0, t.Pattern, Cross)
                     If Not Result.Columns.Contains(Col) Then Result.Columns.Add(Col, GetType(Decimal))
-                    Dim Row = Found(Id)
                     Row(Col) = If(IsDBNull(Row(Col)), 0D, Row(Col)) + CDec(r(t.Name))
                 Next
             Next

@@ -9,8 +9,9 @@ Module Host
         Dim Source = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../project"))
         Dim Folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         For Each f In Directory.GetFiles(Source, "*", SearchOption.AllDirectories)
-            Directory.CreateDirectory(Path.GetDirectoryName(Folder & f.Substring(Source.Length)))
-            File.Copy(f, Folder & f.Substring(Source.Length))
+            Dim Copy = Folder & f.Substring(Source.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(Copy))
+            File.Copy(f, Copy)
         Next
         MessageShown = Nothing
         Using Timer As New Timer With {.Interval = 50, .Enabled = True}
