@@ -2,8 +2,8 @@ Public Class ReportTests
     <Theory>
     <InlineData("出库单", "出库单", "Printed")>
     <InlineData("表格页面预览", "分组统计", "Previewed")>
-    <InlineData("分组统计预览", "分组统计", "Printed")>
-    Sub ReportButtonsSaveAndPrintTheReport(Button As String, Report As String, Shown As String)
+    <InlineData("分组统计预览", "分组统计", "Previewed")>
+    Sub ReportButtonsSaveAndShowTheReport(Button As String, Report As String, Shown As String)
         Dim Folder = OpenProject()
         Dim Output As New StringWriter, Console = System.Console.Out
         System.Console.SetOut(Output)

@@ -534,7 +534,8 @@ Partial Public Module UserCode
         Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = App.Workbooks.Open(FilePath)
         Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = xlBook.Worksheets(1)
 
-        xlSheet.PrintOut()
+        App.Visible = True
+        xlSheet.PrintPreview()
         App.Quit()
     End Sub
     Public Sub Click_25cd6674(ByVal e As Foxtable.ControlEventArgs) '分雇员小计.Button57.Click

@@ -12,6 +12,7 @@ Partial Public Module UserCode
 		'e.Table是发生事件的表格,e.TableView是表格视图
 		Dim p As WinForm.PictureBox
 		Dim r As Row = e.Table.Current
+		If r Is Nothing Then Return
 
 		'获取窗口上的两个控件
 		p = CType(GlobalProperties.Forms("下拉窗口").Controls("PictureBox1"), WinForm.PictureBox)
