@@ -43,12 +43,14 @@ Namespace Foxtable
             Next
         End Sub
 
+        ''' <summary>A new filter changes the rows under the current position, so it raises the control's PositionChanged.</summary>
         Public Property Filter As String
             Get
                 Return Rows.RowFilter
             End Get
             Set(value As String)
                 Rows.RowFilter = value
+                Project.Raise(PositionChanged, New TableEventArgs With {.Table = Me})
             End Set
         End Property
 

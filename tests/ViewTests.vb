@@ -55,7 +55,6 @@ Public Class ViewTests
 
         Window.Open()
         Tables("下拉窗口_Table1").Filter = "姓名 = '无'"
-        UserCode.PositionChanged(New TableEventArgs With {.Table = Tables("下拉窗口_Table1")})
         Assert.Equal("财务部", CType(Window.Controls("TextBox1"), WinForm.TextBox).Value)
         UserCode.DoubleClick(New RowColEventArgs)
         Assert.Equal("李四", Window.DropDownBox.Value)
